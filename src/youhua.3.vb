@@ -34,10 +34,11 @@ Partial Public Class youhua
             Next
         Next
         ' Every entry left with shu 0 lowers cplei by one, including one entered with a count of
-        ' 0.
+        ' 0. The marks after it move, so zhuanhuan maps them back.
         For i = 0 To cpleizhen - 1
             If cpin(i).shu = 0 Then
                 cplei = cplei - 1
+                zhuanhuanflag = 1
             End If
         Next
         j = 0
@@ -302,7 +303,13 @@ Partial Public Class youhua
     End Function
 
     Public Function jieguo3(ByRef zongyouhualv As Single, ByRef kouchuyouhualv As Single, ByRef yuliaoyouhualv As Single, ByRef chengpinzongpingfang As Single, ByRef haocaizongpingfang As Single, ByRef chengpinzongkuaishu As Integer)
-
+        ' jisuan sums the kinds' kept plans in slot youhuacishu + 1.
+        chengpinzongpingfang = sumzong(youhuacishu + 1)
+        haocaizongpingfang = bcaizong(youhuacishu + 1)
+        chengpinzongkuaishu = zonggongkuai(youhuacishu + 1)
+        zongyouhualv = sumzong(youhuacishu + 1) / bcaizong(youhuacishu + 1)
+        kouchuyouhualv = sumzong2(youhuacishu + 1) / bcaizong2(youhuacishu + 1)
+        yuliaoyouhualv = sumzong1(youhuacishu + 1) / bcaizong(youhuacishu + 1)
     End Function
     Public Function jieguo1(ByVal i As Integer, ByRef mark As Integer, ByRef flag As Byte, ByRef num As Integer, ByRef int1 As Integer)
 
@@ -432,6 +439,8 @@ Partial Public Class youhua
         ' kaishiqian runs on the form's thread and finishes before the background work starts.
         kaishiqian()
         zuihouyitiao = 0
+        ' ProgressChanged enables Button1 once the last kind reports.
+        Button1.Enabled = False
         Me.BackgroundWorker1.RunWorkerAsync()
     End Sub
 End Class

@@ -137,6 +137,14 @@ Partial Public Class youhua
                 zuihouyitiao = yuantiao
                 ypcpinzongyouhua(kkkkzl) = bili
                 fanzuidaliyonglv = ge
+                ' Slot youhuacishu + 1, past every pass, sums the kept plans of the run's kinds
+                ' for jieguo3.
+                sumzong(youhuacishu + 1) = sumzong(youhuacishu + 1) + sumzong(ge)
+                sumzong1(youhuacishu + 1) = sumzong1(youhuacishu + 1) + sumzong1(ge)
+                sumzong2(youhuacishu + 1) = sumzong2(youhuacishu + 1) + sumzong2(ge)
+                bcaizong(youhuacishu + 1) = bcaizong(youhuacishu + 1) + bcaizong(ge)
+                bcaizong2(youhuacishu + 1) = bcaizong2(youhuacishu + 1) + bcaizong2(ge)
+                zonggongkuai(youhuacishu + 1) = zonggongkuai(youhuacishu + 1) + zonggongkuai(ge)
                 ypflagcun = bcaiflag
                 ypcpinzongyuliao(kkkkzl) = zheceng
                 For a = 0 To bcaiflag - 1

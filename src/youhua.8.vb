@@ -317,6 +317,58 @@ Partial Public Class youhua
             Next
         End If
     End Sub
+    ''' <summary>
+    ''' Plans each kind that kaishiqian built, in one pass: on the leftovers first when
+    ''' yuliaojiarflag is set, then on the boards, which youhuajisuanyu reads in place of the
+    ''' leftovers. jisuan keeps the kind's plan, and paiwanflagsuoyou tells RunWorkerCompleted
+    ''' that every kind is done.
+    ''' </summary>
+    Private Sub youhuajisuan()
+        Dim i As Integer
+        Dim yuliaocunfang() As yuliao1
+        Dim yuleicunfang As Integer
+        paiwanflagsuoyou = 0
+        For kkkkzl = 0 To zhongleizong.Count - 1
+            Call kaishi()
+            ' youhuajisuanyu adds to what a row holds, so the previous kind's rows are cleared.
+            Array.Clear(ypcpin, 0, ypcpin.Length)
+            bcaiflag = 0
+            If yuliaojiarflag <> 0 Then Call youhuajisuanyu()
+            If bolidaoyuliaoflag = 1 Then
+                yuliaocunfang = yuliao
+                yuleicunfang = yulei
+                ReDim yuliao(bclei)
+                For i = 0 To bclei - 1
+                    yuliao(i).chang = bcai(i).chang
+                    yuliao(i).kuan = bcai(i).kuan
+                    yuliao(i).shu = bcai(i).shu
+                    yuliao(i).mark = bcai(i).mark
+                    yuliao(i).hou = bcai(i).hou
+                    yuliao(i).yesno = bcai(i).yesno
+                    yuliao(i).leiji = bcai(i).leiji
+                    yuliao(i).x = bcai(i).x
+                    yuliao(i).y = bcai(i).y
+                    yuliao(i).danjia = bcai(i).danjia
+                    yuliao(i).biaoji = bcai(i).biaoji
+                    yuliao(i).yanse = bcai(i).yanse
+                    yuliao(i).wenli = bcai(i).wenli
+                Next
+                yulei = bclei
+                i = bcaiflag
+                Call youhuajisuanyu()
+                ' Rows cut from boards: ypcpinY + 1 is the board's index in bcai, and the flag is
+                ' not 5.
+                For i = i To bcaiflag - 1
+                    ypcpin(i, ypcpinY + 2).mark = 1
+                Next
+                yuliao = yuliaocunfang
+                yulei = yuleicunfang
+            End If
+            paiwanflag = 1
+            Call jisuan(0)
+        Next
+        paiwanflagsuoyou = 1
+    End Sub
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Call youhuajisuan()
     End Sub

@@ -10,6 +10,34 @@ Imports System.Xml.Serialization
 
 Namespace evnenex
     
+    ''' <summary>
+    ''' SOAP client of the licence service. Its address comes from the setting
+    ''' obvimex_com_obvimex_www_Service, so an app.config can point it elsewhere.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Web.Services.WebServiceBindingAttribute(Name:="ServiceSoap", [Namespace]:="http://tempuri.org/")>  _
+    Partial Public Class Service
+        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+        
+        Public Sub New()
+            MyBase.New
+            Me.Url = Global.obvimex.My.MySettings.Default.obvimex_com_obvimex_www_Service
+        End Sub
+        
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/denglu", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function denglu(ByVal yonghuming As String, ByVal bangding As String, ByVal mima As String) As Integer
+            Dim results() As Object = Me.Invoke("denglu", New Object() {yonghuming, bangding, mima})
+            Return CType(results(0),Integer)
+        End Function
+        
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/fanhui", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function fanhui() As String
+            Dim results() As Object = Me.Invoke("fanhui", New Object(-1) {})
+            Return CType(results(0),String)
+        End Function
+    End Class
+    
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.5483"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code")>  _
