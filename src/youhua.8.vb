@@ -387,8 +387,9 @@ Partial Public Class youhua
             DataGridView1.Item(0, jishue * 2 + 1).Value = "优化率：" & Format(ypcpinzongyouhua(jishue) * 100, "0.0000")
 
         Next
-        ' The button is enabled only once the last kind has reported.
-        If kkkkzl = zhongleizong.Count - 1 Then Button1.Enabled = True
+        ' The button is enabled only once the last kind has reported. The report carries its kind,
+        ' since kkkkzl may have moved on by the time it arrives.
+        If e.UserState = zhongleizong.Count - 1 Then Button1.Enabled = True
     End Sub
 
 

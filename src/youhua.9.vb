@@ -2431,9 +2431,9 @@ Partial Public Class youhua
                             ' rounded. With bcaiflag 3 and cplei 9 it reports 4 / 10 * 100 =
                             ' 40. Once bcaiflag reaches cplei, the second formula approaches
                             ' 100 without reaching it; 12 rows give 92.
-                            BackgroundWorker1.ReportProgress((bcaiflag + 1) / (cplei + 1) * 100)
+                            BackgroundWorker1.ReportProgress((bcaiflag + 1) / (cplei + 1) * 100, kkkkzl)
                         Else
-                            BackgroundWorker1.ReportProgress((bcaiflag) / (bcaiflag + 1) * 100)
+                            BackgroundWorker1.ReportProgress((bcaiflag) / (bcaiflag + 1) * 100, kkkkzl)
                         End If
                         ' Clears the next row's piece list, its per-product counts and marker
                         ' slots ypcpinY to ypcpinY + 8, so counting for the next pattern
