@@ -210,18 +210,17 @@ Public Class youhuaTests
     Public Sub Jieguo3SumsTheKeptPlansOfBothKinds()
         Dim form As youhua = Run(twokinds, twokindsboards, twokindsleftovers)
         Dim partarea, stockarea As Single, pieces As Integer
+        Dim counts() As Integer = Cut(form, twokinds, twokindsboards, twokindsleftovers)
+        For m As Integer = 1 To twokinds.Length
+            Dim part() As String = Split(twokinds(m - 1))
+            partarea += Val(part(0)) * Val(part(1)) * counts(m)
+            pieces += counts(m)
+        Next
         For i As Integer = 0 To 1
             Dim mark, num, count As Integer, flag As Byte
             form.jieguo1(i, mark, flag, num, count)
             Dim stock() As String = Split(If(flag = 5, twokindsleftovers(mark), twokindsboards(mark - 1)))
             stockarea += Val(stock(0)) * Val(stock(1)) * num
-            pieces += count * num
-            For j As Integer = 0 To count - 1
-                Dim x, y As Single, pmark, pnum As Integer, pflag As Byte
-                form.jieguo2(i, j, x, y, pmark, pflag, pnum)
-                Dim part() As String = Split(twokinds(pmark - 1))
-                partarea += Val(part(0)) * Val(part(1)) * num
-            Next
         Next
         Dim zong, kouchu, yuliao, chengpin, haocai As Single, kuaishu As Integer
         form.jieguo3(zong, kouchu, yuliao, chengpin, haocai, kuaishu)
