@@ -333,6 +333,11 @@ Partial Public Class youhua
     End Function
     '  开始优化
     Public Sub kaishiyouhua()
+        ' A second run is never started while the worker is still busy.
+        If Me.BackgroundWorker1.IsBusy Then
+            Exit Sub
+        End If
+
         tingzhiyouhuaflag = 1
         yuanshicpdazong.Clear()
         yuanshiypdazong.Clear()
@@ -371,11 +376,6 @@ Partial Public Class youhua
         ypcpinyuY1 = 1000
         bolidaoyuliaoflag = 1
         Dim i, k, h As Integer
-
-        ' A second run is never started while the worker is still busy.
-        If Me.BackgroundWorker1.IsBusy Then
-            Exit Sub
-        End If
 
         ' From here on, any runtime error in this Sub is skipped and execution moves to the next
         ' statement.

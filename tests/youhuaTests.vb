@@ -26,7 +26,7 @@ Public Class youhuaTests
         Return t
     End Function
 
-    Private Shared Function Run(ByVal parts() As String, ByVal boards() As String, ByVal leftovers() As String, Optional ByVal before As Action(Of youhua) = Nothing, Optional ByVal press As Boolean = False) As youhua
+    Private Shared Function Run(ByVal parts() As String, ByVal boards() As String, ByVal leftovers() As String, Optional ByVal before As Action(Of youhua) = Nothing, Optional ByVal press As Boolean = False, Optional ByVal twice As Boolean = False) As youhua
         Dim form As youhua = Nothing
         Dim fault As Exception = Nothing
         Dim done As New ManualResetEventSlim()
@@ -52,6 +52,7 @@ Public Class youhuaTests
                         form.canshuyu(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", 0, False)
                     Next
                     form.kaishiyouhua()
+                    If twice Then form.kaishiyouhua()
                     Dim button As Button = form.Controls("Button1")
                     Dim limit As Date = Now.AddMinutes(2)
                     Do Until walked OrElse Now > limit
@@ -196,6 +197,35 @@ Public Class youhuaTests
         Assert.Equal(1, mark)
         form.jieguo2(1, 0, x, y, mark, flag, num)
         Assert.InRange(mark, 2, 31)
+    End Sub
+
+    <Fact>
+    Public Sub SecondKaishiyouhuaWhileBusyKeepsTheRunningPlan()
+        Dim parts() As String = {"700 500 5 white", "350 250 9 white"}
+        Dim boards() As String = {"2440 1220 10 white"}
+        Dim form As youhua = Run(parts, boards, {}, twice:=True)
+        AllCut(Cut(form, parts, boards, {}), parts)
+        Dim zong, kouchu, yuliao, chengpin, haocai As Single, kuaishu As Integer
+        form.jieguo3(zong, kouchu, yuliao, chengpin, haocai, kuaishu)
+        Assert.Equal(14, kuaishu)
+    End Sub
+
+    <Fact>
+    Public Sub CeshiRaisesWalkedOnce()
+        Dim walks As Integer = 0
+        Dim done As New ManualResetEventSlim()
+        runs.Add(
+            Sub()
+                Try
+                    Dim form As New youhua()
+                    AddHandler form.myjieguo.walked, Sub() walks += 1
+                    form.ceshi()
+                Finally
+                    done.Set()
+                End Try
+            End Sub)
+        done.Wait()
+        Assert.Equal(1, walks)
     End Sub
 
     <Fact>
