@@ -26,41 +26,14 @@ Public Class youhuaTests
         Return t
     End Function
 
-    Private Shared Function Run(ByVal parts() As String, ByVal boards() As String, ByVal leftovers() As String, Optional ByVal before As Action(Of youhua) = Nothing, Optional ByVal press As Boolean = False, Optional ByVal twice As Boolean = False) As youhua
-        Dim form As youhua = Nothing
+    ' Runs a on the UI thread, waits for it and throws what it threw.
+    Private Shared Sub OnUi(ByVal a As Action)
         Dim fault As Exception = Nothing
         Dim done As New ManualResetEventSlim()
         runs.Add(
             Sub()
                 Try
-                    form = New youhua()
-                    Dim walked As Boolean = False
-                    AddHandler form.myjieguo.walked, Sub() walked = True
-                    If before IsNot Nothing Then before(form)
-                    form.canshu(4, 0, 0, 0, 200, If(leftovers.Length > 0, 1, 0), 0, 0, 0, 0)
-                    form.canshuzongshu(parts.Length, boards.Length, leftovers.Length)
-                    For i As Integer = 0 To parts.Length - 1
-                        Dim f() As String = Split(parts(i))
-                        form.canshucp(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", "", "", False)
-                    Next
-                    For i As Integer = 0 To boards.Length - 1
-                        Dim f() As String = Split(boards(i))
-                        form.canshubc(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", 0, False)
-                    Next
-                    For i As Integer = 0 To leftovers.Length - 1
-                        Dim f() As String = Split(leftovers(i))
-                        form.canshuyu(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", 0, False)
-                    Next
-                    form.kaishiyouhua()
-                    If twice Then form.kaishiyouhua()
-                    Dim button As Button = form.Controls("Button1")
-                    Dim limit As Date = Now.AddMinutes(2)
-                    Do Until walked OrElse Now > limit
-                        If press AndAlso button.Enabled Then button.PerformClick()
-                        Application.DoEvents()
-                        Thread.Sleep(5)
-                    Loop
-                    Assert.True(walked, "myjieguo.walked was not raised")
+                    a()
                 Catch ex As Exception
                     fault = ex
                 End Try
@@ -68,6 +41,41 @@ Public Class youhuaTests
             End Sub)
         done.Wait()
         If fault IsNot Nothing Then Throw fault
+    End Sub
+
+    Private Shared Function Run(ByVal parts() As String, ByVal boards() As String, ByVal leftovers() As String, Optional ByVal before As Action(Of youhua) = Nothing, Optional ByVal press As Boolean = False, Optional ByVal twice As Boolean = False) As youhua
+        Dim form As youhua = Nothing
+        OnUi(
+            Sub()
+                form = New youhua()
+                Dim walked As Boolean = False
+                AddHandler form.myjieguo.walked, Sub() walked = True
+                If before IsNot Nothing Then before(form)
+                form.canshu(4, 0, 0, 0, 200, If(leftovers.Length > 0, 1, 0), 0, 0, 0, 0)
+                form.canshuzongshu(parts.Length, boards.Length, leftovers.Length)
+                For i As Integer = 0 To parts.Length - 1
+                    Dim f() As String = Split(parts(i))
+                    form.canshucp(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", "", "", False)
+                Next
+                For i As Integer = 0 To boards.Length - 1
+                    Dim f() As String = Split(boards(i))
+                    form.canshubc(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", 0, False)
+                Next
+                For i As Integer = 0 To leftovers.Length - 1
+                    Dim f() As String = Split(leftovers(i))
+                    form.canshuyu(i, Val(f(0)), Val(f(1)), Val(f(2)), 18, f(3), "", 0, False)
+                Next
+                form.kaishiyouhua()
+                If twice Then form.kaishiyouhua()
+                Dim button As Button = form.Controls("Button1")
+                Dim limit As Date = Now.AddMinutes(2)
+                Do Until walked OrElse Now > limit
+                    If press AndAlso button.Enabled Then button.PerformClick()
+                    Application.DoEvents()
+                    Thread.Sleep(5)
+                Loop
+                Assert.True(walked, "myjieguo.walked was not raised")
+            End Sub)
         Return form
     End Function
 
@@ -213,18 +221,12 @@ Public Class youhuaTests
     <Fact>
     Public Sub CeshiRaisesWalkedOnce()
         Dim walks As Integer = 0
-        Dim done As New ManualResetEventSlim()
-        runs.Add(
+        OnUi(
             Sub()
-                Try
-                    Dim form As New youhua()
-                    AddHandler form.myjieguo.walked, Sub() walks += 1
-                    form.ceshi()
-                Finally
-                    done.Set()
-                End Try
+                Dim form As New youhua()
+                AddHandler form.myjieguo.walked, Sub() walks += 1
+                form.ceshi()
             End Sub)
-        done.Wait()
         Assert.Equal(1, walks)
     End Sub
 
