@@ -155,8 +155,8 @@ Partial Public Class youhua
                     dayuliaozhen(j) = ypyuliao
                 End If
             Next
-            yuanshiyldazong.Add(yl)
-            yldazong.Add(yuanshiyl)
+            yuanshiyldazong.Add(yuanshiyl)
+            yldazong.Add(yl)
 
         Next
 

@@ -80,8 +80,9 @@ Public Class youhuaTests
     End Function
 
     ' Checks that every placement lies inside its stock and overlaps no other one, and returns the
-    ' pieces cut of each part mark (repeat counts included). After a run x runs across the stock's
-    ' kuan and y along its chang; flag 1 turns the part.
+    ' pieces cut of each part mark (repeat counts included). Turning is allowed, so the stock lies
+    ' with its long side as chang; after a run x runs across its kuan and y along its chang, and
+    ' flag 1 turns the part.
     Private Shared Function Cut(ByVal form As youhua, ByVal parts() As String, ByVal boards() As String, ByVal leftovers() As String) As Integer()
         Dim counts(parts.Length) As Integer
         Dim n As Single
@@ -92,6 +93,7 @@ Public Class youhuaTests
             form.jieguo1(i, mark, flag, num, count)
             If count = 0 Then Continue For
             Dim stock() As String = Split(If(flag = 5, leftovers(mark), boards(mark - 1)))
+            Dim kuan As Single = Math.Min(Val(stock(0)), Val(stock(1))), chang As Single = Math.Max(Val(stock(0)), Val(stock(1)))
             Dim rects As New List(Of Single())
             For j As Integer = 0 To count - 1
                 Dim x, y As Single
@@ -101,7 +103,7 @@ Public Class youhuaTests
                 Dim part() As String = Split(parts(pmark - 1))
                 Dim w As Single = If(pflag = 1, Val(part(1)), Val(part(0)))
                 Dim h As Single = If(pflag = 1, Val(part(0)), Val(part(1)))
-                Assert.True(x >= 0 And y >= 0 And x + w <= Val(stock(1)) And y + h <= Val(stock(0)), "layout " & i & " part " & j & " lies outside its stock")
+                Assert.True(x >= 0 And y >= 0 And x + w <= kuan And y + h <= chang, "layout " & i & " part " & j & " lies outside its stock")
                 For Each r As Single() In rects
                     Assert.False(x < r(0) + r(2) And r(0) < x + w And y < r(1) + r(3) And r(1) < y + h, "layout " & i & " part " & j & " overlaps another")
                 Next
@@ -179,6 +181,14 @@ Public Class youhuaTests
         form.jieguo1(1, mark, flag, num, count)
         Assert.Equal(1, mark)
         Assert.NotEqual(5, CInt(flag))
+
+        ' A leftover entered with its narrow side first is turned like the boards and parts.
+        parts = {"450 300 4 white"}
+        leftovers = {"700 1000 1 white"}
+        form = Run(parts, boards, leftovers)
+        AllCut(Cut(form, parts, boards, leftovers), parts)
+        form.jieguo1(0, mark, flag, num, count)
+        Assert.Equal({5, 4}, {CInt(flag), count})
     End Sub
 
     <Fact>
