@@ -323,7 +323,7 @@ Partial Public Class youhua
                                     If yp(2).chang < zuixiaobanchang Or yp(2).kuan < zuixiaobanchang Then
                                         sheng += yp(2).chang * yp(2).kuan
                                     End If
-                                    langfeitong0 = langfeitong0 + m1 * youxian(i)
+                                    langfeitong0 = langfeitong0 + linshiyp * youxian(i)
                                     langfein0 = langfein0 + sheng
                                     ' This is the pruning test. VB And binds tighter than Or, so
                                     ' it reads (A And B) Or moushiflag = 1, and moushiflag = 1
@@ -408,6 +408,7 @@ Partial Public Class youhua
                                         zuihoushu22biao = 0
                                         zuihoushu23 = 0
                                         zuihoushu23biao = 0
+                                        yuliao = 0
                                         ' Only a strip that is at least zuixiaobanchang on both
                                         ' sides, and no smaller in area than the last entry of
                                         ' mdcpinyong, is sent to the recursion.
@@ -462,9 +463,12 @@ Partial Public Class youhua
                                             End If
                                         Next
                                         ' The area of yp(1) that its recursion did not fill is
-                                        ' charged as waste before yp(2) is considered.
-                                        langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
-                                        sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                        ' charged as waste before yp(2) is considered. A strip
+                                        ' too small for it is already counted in sheng.
+                                        If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang Then
+                                            langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
+                                            sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                        End If
 
                                         ' These are the same two tests, rerun with the unfilled
                                         ' part of yp(1) now counted as waste. AndAlso means yp(2)
@@ -766,6 +770,7 @@ Partial Public Class youhua
                                     zuihoushu22biao = 0
                                     zuihoushu23 = 0
                                     zuihoushu23biao = 0
+                                    yuliao = 0
                                     If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang And (yp(1).chang * yp(1).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         yuliao = zuihou1(yp(1), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
                                         cjzjf4 = cjzjf4 + yuliao
@@ -803,8 +808,10 @@ Partial Public Class youhua
                                             j = ypcpinY + 1
                                         End If
                                     Next
-                                    langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
-                                    sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang Then
+                                        langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
+                                        sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    End If
 
                                     If (1 - langfein0 / (zuihoubancai.chang * zuihoubancai.kuan) + langfeitong0 + jiashanghenxiao >= zuihoumaxliyonglv + zuihouyouxian2 And 1 - ((t - ssho) * fjm + sheng) / (zuihoubancailin.chang * zuihoubancailin.kuan) + jiashanghenxiao >= maxfeng Or moushiflag = 1) AndAlso (yp(2).chang >= zuixiaobanchang And yp(2).kuan >= zuixiaobanchang And yp(2).chang * yp(2).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         cjzjf4 = cjzjf4 + zuihou1(yp(2), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
@@ -1043,6 +1050,7 @@ Partial Public Class youhua
                                     zuihoushu22biao = 0
                                     zuihoushu23 = 0
                                     zuihoushu23biao = 0
+                                    yuliao = 0
                                     If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang And (yp(1).chang * yp(1).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         yuliao = zuihou1(yp(1), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
                                         cjzjf4 = cjzjf4 + yuliao
@@ -1077,8 +1085,10 @@ Partial Public Class youhua
                                             j = ypcpinY + 1
                                         End If
                                     Next
-                                    langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
-                                    sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang Then
+                                        langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
+                                        sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    End If
 
                                     If (1 - langfein0 / (zuihoubancai.chang * zuihoubancai.kuan) + langfeitong0 + jiashanghenxiao >= zuihoumaxliyonglv + zuihouyouxian2 And 1 - ((t - ssho) * fjm + sheng) / (zuihoubancailin.chang * zuihoubancailin.kuan) + jiashanghenxiao >= maxfeng Or moushiflag = 1) AndAlso (yp(2).chang >= zuixiaobanchang And yp(2).kuan >= zuixiaobanchang And yp(2).chang * yp(2).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         cjzjf4 = cjzjf4 + zuihou1(yp(2), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
@@ -1314,6 +1324,7 @@ Partial Public Class youhua
                                     zuihoushu22biao = 0
                                     zuihoushu23 = 0
                                     zuihoushu23biao = 0
+                                    yuliao = 0
                                     If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang And (yp(1).chang * yp(1).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         yuliao = zuihou1(yp(1), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
                                         cjzjf4 = cjzjf4 + yuliao
@@ -1348,10 +1359,12 @@ Partial Public Class youhua
                                             j = ypcpinY + 1
                                         End If
                                     Next
-                                    langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
-                                    sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang Then
+                                        langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
+                                        sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    End If
 
-                                    If (1 - langfein0 / (zuihoubancai.chang * zuihoubancai.kuan) + zuihouyouxian4 + jiashanghenxiao >= zuihoumaxliyonglv + zuihouyouxian2 And 1 - ((t - ssho) * fjm + sheng) / (zuihoubancailin.chang * zuihoubancailin.kuan) + jiashanghenxiao >= maxfeng Or moushiflag = 1) AndAlso (yp(2).chang >= zuixiaobanchang And yp(2).kuan >= zuixiaobanchang And yp(2).chang * yp(2).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
+                                    If (1 - langfein0 / (zuihoubancai.chang * zuihoubancai.kuan) + langfeitong0 + jiashanghenxiao >= zuihoumaxliyonglv + zuihouyouxian2 And 1 - ((t - ssho) * fjm + sheng) / (zuihoubancailin.chang * zuihoubancailin.kuan) + jiashanghenxiao >= maxfeng Or moushiflag = 1) AndAlso (yp(2).chang >= zuixiaobanchang And yp(2).kuan >= zuixiaobanchang And yp(2).chang * yp(2).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         cjzjf4 = cjzjf4 + zuihou1(yp(2), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
                                         zuihouypyliaolin(4) = zuihou1ypyliao(0)
                                         zuihouypyliaolin(5) = zuihou1ypyliao(1)
@@ -1587,6 +1600,7 @@ Partial Public Class youhua
                                     zuihoushu22biao = 0
                                     zuihoushu23 = 0
                                     zuihoushu23biao = 0
+                                    yuliao = 0
                                     If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang And (yp(1).chang * yp(1).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         yuliao = zuihou1(yp(1), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
                                         cjzjf4 = cjzjf4 + yuliao
@@ -1621,8 +1635,10 @@ Partial Public Class youhua
                                             j = ypcpinY + 1
                                         End If
                                     Next
-                                    langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
-                                    sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    If yp(1).chang >= zuixiaobanchang And yp(1).kuan >= zuixiaobanchang Then
+                                        langfein0 = langfein0 + yp(1).chang * yp(1).kuan - yuliao
+                                        sheng = sheng + yp(1).chang * yp(1).kuan - yuliao
+                                    End If
 
                                     If (1 - langfein0 / (zuihoubancai.chang * zuihoubancai.kuan) + langfeitong0 + jiashanghenxiao >= zuihoumaxliyonglv + zuihouyouxian2 And 1 - ((t - ssho) * fjm + sheng) / (zuihoubancailin.chang * zuihoubancailin.kuan) + jiashanghenxiao >= maxfeng Or moushiflag = 1) AndAlso (yp(2).chang >= zuixiaobanchang And yp(2).kuan >= zuixiaobanchang And yp(2).chang * yp(2).kuan >= mdcpinyong(cplei - 1).chang * mdcpinyong(cplei - 1).kuan) Then
                                         cjzjf4 = cjzjf4 + zuihou1(yp(2), zuihoubancai, zuihoumaxliyonglv, langfein0, langfeitong0, zuihouyouxian2)
