@@ -128,9 +128,11 @@ Partial Public Class youhua
                     ' below.
                     If shoudongflag = 1 And zuihou1Iyu >= shoudongmin And zuihou1Iyu <= shoudongmax Then
                         zuihou1Ishuliang = zuihou1Ishuliang - 1
+                        zuihou1Iyu = zuihou1Iyu + cpin(zuihou1Ij).kuan + jufeng
                     End If
                     If shoudongflag = 1 And zuihou1Iyu1 >= shoudongmin And zuihou1Iyu1 <= shoudongmax Then
                         zuihou1Ishuliang1 = zuihou1Ishuliang1 - 1
+                        zuihou1Iyu1 = zuihou1Iyu1 + cpin(zuihou1Ij).chang + jufeng
                     End If
 
                     If zuihou1Ishuliang1 > 0 And zuihou1Ishuliang > 0 Then
@@ -191,6 +193,8 @@ Partial Public Class youhua
                                 zuihoushu4 = zuihou1Ishuliang * zuihou1Ishuliang1
 
                                 zuihou1Ilangfei1 = 0
+                                x1 = 0
+                                x2 = 0
                                 zuihou1Ilangfei2 = zuihou1langfei
 
 
@@ -537,6 +541,7 @@ Partial Public Class youhua
                                 For yuan = 0 To cplei - 1
                                     m = cdcpin(yuan).mark - 1
                                     If cpin(m).shu > 0 Then
+                                        geshu1 = 0
                                         suan1 = Int((zuihou1Ilinshibancai(0).kuan + jufeng) / (cpin(m).kuan + jufeng))
                                         suan2 = Int((zuihou1Ilinshibancai(0).chang + jufeng) / (cpin(m).chang + jufeng))
                                         jiayu = (zuihou1Ilinshibancai(0).kuan + jufeng) Mod (cpin(m).kuan + jufeng) - jufeng
@@ -750,10 +755,10 @@ Partial Public Class youhua
                             houhou = 0
 
 
-                            ' houhou is the largest area among slots whose zuihouypyliaolin mark
+                            ' houhou is the largest area among slots whose zuihou1ypyliaolin mark
                             ' is 1. It settles exact ties in the comparison below.
                             For zuihou1Ikk = 0 To 3
-                                If zuihouypyliaolin(zuihou1Ikk).mark = 1 Then
+                                If zuihou1ypyliaolin(zuihou1Ikk).mark = 1 Then
                                     If zuihou1ypyliaolin(zuihou1Ikk).chang * zuihou1ypyliaolin(zuihou1Ikk).kuan > houhou Then
                                         houhou = zuihou1ypyliaolin(zuihou1Ikk).chang * zuihou1ypyliaolin(zuihou1Ikk).kuan
                                     End If
@@ -879,9 +884,11 @@ Partial Public Class youhua
 
                     If shoudongflag = 1 And zuihou1Iyu >= shoudongmin And zuihou1Iyu <= shoudongmax Then
                         zuihou1Ishuliang = zuihou1Ishuliang - 1
+                        zuihou1Iyu = zuihou1Iyu + cpin(zuihou1Ij).chang + jufeng
                     End If
                     If shoudongflag = 1 And zuihou1Iyu1 >= shoudongmin And zuihou1Iyu1 <= shoudongmax Then
                         zuihou1Ishuliang1 = zuihou1Ishuliang1 - 1
+                        zuihou1Iyu1 = zuihou1Iyu1 + cpin(zuihou1Ij).kuan + jufeng
                     End If
 
                     If zuihou1Ishuliang1 > 0 And zuihou1Ishuliang > 0 Then
@@ -921,6 +928,8 @@ Partial Public Class youhua
                                 zuihoushu4 = zuihou1Ishuliang * zuihou1Ishuliang1
 
                                 zuihou1Ilangfei1 = 0
+                                x1 = 0
+                                x2 = 0
                                 zuihou1Ilangfei2 = zuihou1langfei
                                 zuihou1Iyouxian = zuihou1youxian4
 
@@ -1212,6 +1221,7 @@ Partial Public Class youhua
                                 For yuan = 0 To cplei - 1
                                     m = kdcpin(yuan).mark - 1
                                     If cpin(m).shu > 0 And cpin(m).yesno = "False" Then
+                                        geshu1 = 0
                                         suan1 = Int((zuihou1Ilinshibancai(0).kuan + jufeng) / (cpin(m).chang + jufeng))
                                         suan2 = Int((zuihou1Ilinshibancai(0).chang + jufeng) / (cpin(m).kuan + jufeng))
                                         jiayu = (zuihou1Ilinshibancai(0).kuan + jufeng) Mod (cpin(m).chang + jufeng) - jufeng
@@ -1261,9 +1271,9 @@ Partial Public Class youhua
                                                 End If
 
 
-                                                zuihou1Ilinshibancai(2).chang = zuihou1Ilinshibancai(0).chang - suan2 * (cpin(m).chang + jufeng)
-                                                zuihou1Ilinshibancai(2).kuan = suan1 * (cpin(m).kuan + jufeng) - jufeng
-                                                zuihou1Ilinshibancai(2).x = zuihou1Ilinshibancai(0).x + suan2 * (cpin(m).chang + jufeng)
+                                                zuihou1Ilinshibancai(2).chang = zuihou1Ilinshibancai(0).chang - suan2 * (cpin(m).kuan + jufeng)
+                                                zuihou1Ilinshibancai(2).kuan = suan1 * (cpin(m).chang + jufeng) - jufeng
+                                                zuihou1Ilinshibancai(2).x = zuihou1Ilinshibancai(0).x + suan2 * (cpin(m).kuan + jufeng)
                                                 zuihou1Ilinshibancai(2).y = zuihou1Ilinshibancai(0).y
 
                                                 zuihou1Ilinshibancai(0).chang = zuihou1Ilinshibancai(0).chang
@@ -1320,9 +1330,9 @@ Partial Public Class youhua
                                                     Next
                                                 End If
 
-                                                zuihou1Ilinshibancai(3).chang = zuihou1Ilinshibancai(1).chang - suan2 * (cpin(m).chang + jufeng)
-                                                zuihou1Ilinshibancai(3).kuan = suan1 * (cpin(m).kuan + jufeng) - jufeng
-                                                zuihou1Ilinshibancai(3).x = zuihou1Ilinshibancai(1).x + suan2 * (cpin(m).chang + jufeng)
+                                                zuihou1Ilinshibancai(3).chang = zuihou1Ilinshibancai(1).chang - suan2 * (cpin(m).kuan + jufeng)
+                                                zuihou1Ilinshibancai(3).kuan = suan1 * (cpin(m).chang + jufeng) - jufeng
+                                                zuihou1Ilinshibancai(3).x = zuihou1Ilinshibancai(1).x + suan2 * (cpin(m).kuan + jufeng)
                                                 zuihou1Ilinshibancai(3).y = zuihou1Ilinshibancai(1).y
 
                                                 zuihou1Ilinshibancai(1).chang = zuihou1Ilinshibancai(1).chang
@@ -1389,7 +1399,7 @@ Partial Public Class youhua
 
 
                             For zuihou1Ikk = 0 To 3
-                                If zuihouypyliaolin(zuihou1Ikk).mark = 1 Then
+                                If zuihou1ypyliaolin(zuihou1Ikk).mark = 1 Then
                                     If zuihou1ypyliaolin(zuihou1Ikk).chang * zuihou1ypyliaolin(zuihou1Ikk).kuan > houhou Then
                                         houhou = zuihou1ypyliaolin(zuihou1Ikk).chang * zuihou1ypyliaolin(zuihou1Ikk).kuan
                                     End If
