@@ -117,12 +117,15 @@ Partial Public Class youhua
                                 Mzkuan = 0
                             End If
                             ' In manual mode, a leftover width between shoudongmin and shoudongmax
-                            ' makes this direction cut one fewer row.
+                            ' makes this direction cut one fewer row, which widens that leftover by
+                            ' one part and one gap.
                             If shoudongflag = 1 And Mykuan >= shoudongmin And Mykuan <= shoudongmax Then
                                 jkuan = jkuan - 1
+                                Mykuan = Mykuan + cpin(shang).kuan + jufeng
                             End If
                             If shoudongflag = 1 And Mzkuan >= shoudongmin And Mzkuan <= shoudongmax Then
                                 Jchang = Jchang - 1
+                                Mzkuan = Mzkuan + cpin(shang).chang + jufeng
                             End If
 
                             If Jchang > 0 And jkuan > 0 Then
@@ -211,14 +214,14 @@ Partial Public Class youhua
                                         zuihou2ypyliao(1).y = MbanyuB
                                         If Mykuan >= yuliaoxianding And Mxzhuanzuihoufanwei.chang > yuliaoxianding Then
                                             zuihou2ypyliao(0).mark = 1
-                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan > yuliaoxianding) Then
+                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan - jufeng > yuliaoxianding) Then
                                                 zuihou2ypyliao(1).mark = 1
                                             Else
                                                 zuihou2ypyliao(1).mark = 2
                                             End If
                                         Else
                                             zuihou2ypyliao(0).mark = 2
-                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan > yuliaoxianding) Then
+                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan - jufeng > yuliaoxianding) Then
                                                 zuihou2ypyliao(1).mark = 1
                                             Else
                                                 zuihou2ypyliao(1).mark = 2
@@ -285,9 +288,11 @@ Partial Public Class youhua
                             End If
                             If shoudongflag = 1 And Mykuan >= shoudongmin And Mykuan <= shoudongmax Then
                                 jkuan = jkuan - 1
+                                Mykuan = Mykuan + cpin(shang).chang + jufeng
                             End If
                             If shoudongflag = 1 And Mzkuan >= shoudongmin And Mzkuan <= shoudongmax Then
                                 Jchang = Jchang - 1
+                                Mzkuan = Mzkuan + cpin(shang).kuan + jufeng
                             End If
 
                             If Jchang > 0 And jkuan > 0 Then
@@ -351,14 +356,14 @@ Partial Public Class youhua
                                         zuihou2ypyliao(1).y = MbanyuB
                                         If Mykuan >= yuliaoxianding And Mxzhuanzuihoufanwei.chang > yuliaoxianding Then
                                             zuihou2ypyliao(0).mark = 1
-                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan > yuliaoxianding) Then
+                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan - jufeng > yuliaoxianding) Then
                                                 zuihou2ypyliao(1).mark = 1
                                             Else
                                                 zuihou2ypyliao(1).mark = 2
                                             End If
                                         Else
                                             zuihou2ypyliao(0).mark = 2
-                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan > yuliaoxianding) Then
+                                            If Mzkuan >= yuliaoxianding And (Mxzhuanzuihoufanwei.kuan - Mykuan - jufeng > yuliaoxianding) Then
                                                 zuihou2ypyliao(1).mark = 1
                                             Else
                                                 zuihou2ypyliao(1).mark = 2
@@ -448,12 +453,12 @@ Partial Public Class youhua
                     If yipaiend3(0).mark > 0 Then
                         kaishiypyliao(bcaiflag, i).mark = 0
                         If zuihou4ypyliao(0).mark > 0 Then
-                            zuighoutiaoshu = zuighoutiaoshu + 1
+                            zuighoutiaoshu = Math.Min(zuighoutiaoshu + 1, ypcpinyuY - 1)
                             yuliaozuihou = zuighoutiaoshu
                             kaishiypyliao(bcaiflag, zuighoutiaoshu) = zuihou4ypyliao(0)
                         End If
                         If zuihou4ypyliao(1).mark > 0 Then
-                            zuighoutiaoshu = zuighoutiaoshu + 1
+                            zuighoutiaoshu = Math.Min(zuighoutiaoshu + 1, ypcpinyuY - 1)
                             yuliaozuihou = zuighoutiaoshu
                             kaishiypyliao(bcaiflag, zuighoutiaoshu) = zuihou4ypyliao(1)
                         End If

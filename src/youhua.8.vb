@@ -101,8 +101,14 @@ Partial Public Class youhua
                         If Math.Abs(cpin(j).chang - daik) < 0.001 Then daik = 0
                         ' In manual mode a leftover inside the shoudongmin to shoudongmax range
                         ' gives up one row or column, widening that strip by one piece plus kerf.
-                        If shoudongflag = 1 And dais >= shoudongmin And dais <= shoudongmax Then daishu1 = daishu1 - 1
-                        If shoudongflag = 1 And daik >= shoudongmin And daik <= shoudongmax Then daikuan1 = daikuan1 - 1
+                        If shoudongflag = 1 And dais >= shoudongmin And dais <= shoudongmax Then
+                            daishu1 = daishu1 - 1
+                            dais = dais + cpin(j).kuan + jufeng
+                        End If
+                        If shoudongflag = 1 And daik >= shoudongmin And daik <= shoudongmax Then
+                            daikuan1 = daikuan1 - 1
+                            daik = daik + cpin(j).chang + jufeng
+                        End If
                         ' With no full row and column left the whole routine returns, and no later
                         ' or rotated product is tried.
                         If daikuan1 <= 0 Or daishu1 <= 0 Then Exit Sub
@@ -164,7 +170,7 @@ Partial Public Class youhua
                         ' smaller piece.
                         If dais >= yuliaoxianding And bla.chang > yuliaoxianding Then
                             zuihou4ypyliao(0).mark = 1
-                            If daik >= yuliaoxianding And bla.kuan - dais > yuliaoxianding Then
+                            If daik >= yuliaoxianding And bla.kuan - dais - jufeng > yuliaoxianding Then
                                 zuihou4ypyliao(1).mark = 1
                             Else
                                 zuihou4ypyliao(1).mark = 2
@@ -216,7 +222,7 @@ Partial Public Class youhua
             For jishu = 0 To cplei - 1
                 If bolitingzhi = 0 Then Exit Sub
                 j = cdcpin(jishu).mark - 1 '(j是长产品的排序号之一)
-                If cdcpin(jishu).chang > bla.kuan Then
+                If cdcpin(jishu).chang <= bla.kuan Then
                     If cpin(j).kuan <= bla.chang And cpin(j).chang <= bla.kuan _
                              And cpinzuihou3(j).shu > 0 And cpin(j).yesno = "False" Then
 
@@ -227,8 +233,14 @@ Partial Public Class youhua
 
                         If Math.Abs(cpin(j).chang - dais) < 0.001 Then dais = 0
                         If Math.Abs(cpin(j).kuan - daik) < 0.001 Then daik = 0
-                        If shoudongflag = 1 And dais >= shoudongmin And dais <= shoudongmax Then daishu1 = daishu1 - 1
-                        If shoudongflag = 1 And daik >= shoudongmin And daik <= shoudongmax Then daikuan1 = daikuan1 - 1
+                        If shoudongflag = 1 And dais >= shoudongmin And dais <= shoudongmax Then
+                            daishu1 = daishu1 - 1
+                            dais = dais + cpin(j).chang + jufeng
+                        End If
+                        If shoudongflag = 1 And daik >= shoudongmin And daik <= shoudongmax Then
+                            daikuan1 = daikuan1 - 1
+                            daik = daik + cpin(j).kuan + jufeng
+                        End If
                         ' Without a full grid the rotated pass ends and the region keeps the marks
                         ' set at the top.
                         If daikuan1 <= 0 Or daishu1 <= 0 Then Exit For
