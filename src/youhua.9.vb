@@ -187,11 +187,12 @@ Partial Public Class youhua
             While tim2 = 0
                 If bolitingzhi = 0 Then Exit While
                 tim11 = jilu
-                ' tt1 and cmaxcp hold the best score of this pass and restart at 0; tim11
+                ' tt1, cmaxcp and maxcf hold the best score of this pass and restart at 0; tim11
                 ' restarts at jilu.
                 tt1 = 0
                 tmp1 = 0
                 cmaxcp = 0
+                maxcf = 0
                 ta1 = 0
                 tt22 = 0
                 ' Cleared so the check after the product loop can tell whether this pass
@@ -844,11 +845,11 @@ Partial Public Class youhua
                                                                     ' unrotated (0). The rotated blocks set it to 1, and
                                                                     ' the tie rules of all four blocks read it.
                                                                     kudingzonghongflag = 0
-                                                                    ' maxcf, maxcpinnumb and maxcpmin1 are set only at
-                                                                    ' the top of the method and on acceptance. They
-                                                                    ' therefore carry the last accepted pattern's values
-                                                                    ' into the next pass of the While loop, while tt1
-                                                                    ' and cmaxcp are reset each pass.
+                                                                    ' maxcpinnumb and maxcpmin1 are set only at the top
+                                                                    ' of the method and on acceptance. They therefore
+                                                                    ' carry the last accepted pattern's values into the
+                                                                    ' next pass of the While loop, while tt1, cmaxcp
+                                                                    ' and maxcf are reset each pass.
                                                                     maxcf = maxcp
                                                                     maxcpinnumb = jiaobbbb1
                                                                     maxcpmin1 = cmaxcp1
