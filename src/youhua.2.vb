@@ -160,11 +160,12 @@ Partial Public Class youhua
 
         Next
 
-        ' Five counters per group, all starting at zero and indexed like zhongleizong.
+        ' Five entries per group, indexed like zhongleizong: the kept plan and its offcuts, empty
+        ' until jisuan keeps one, and three counters starting at zero.
         For i = 0 To zhongleizong.Count - 1
 
-            ypcpinzong.Add(0)
-            ypcpinzongyu.Add(0)
+            ypcpinzong.Add(New ArrayList)
+            ypcpinzongyu.Add(New ArrayList)
             ypcpinzongyouhua.Add(0)
             ypcpinzongkouchu.Add(0)
             ypcpinzongyuliao.Add(0)

@@ -197,6 +197,11 @@ Public Class youhuaTests
         Dim boards() As String = {"2440 1220 10 white"}
         Dim counts() As Integer = Cut(Run(parts, boards, {}), parts, boards, {})
         Assert.Equal({0, 4, 0, 6}, counts)
+
+        ' A material with no board of its own gets no layout; the others are still planned.
+        parts = {"600 400 4 white", "800 200 3 oak"}
+        counts = Cut(Run(parts, boards, {}), parts, boards, {})
+        Assert.Equal({0, 4, 0}, counts)
     End Sub
 
     <Fact>
