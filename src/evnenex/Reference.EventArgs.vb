@@ -189,7 +189,7 @@ Namespace evnenex
                 ' failed or cancelled call, however many are read.
                 Me.RaiseExceptionIfNecessary
                 ' Slot 0 is handed back with no conversion, so the caller must cast it.
-                Return CType(Me.results(0),Object)
+                Return Me.results(0)
             End Get
         End Property
         
