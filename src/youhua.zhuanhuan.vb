@@ -195,7 +195,7 @@ Partial Public Class youhua
         Me.BackgroundWorker1.CancelAsync()
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub youhua_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
