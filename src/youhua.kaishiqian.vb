@@ -197,22 +197,21 @@ Partial Public Class youhua
     End Sub
     Public Sub paiban1()
         Dim a As Integer
-        Dim qqq1 As New ArrayList
-        Dim qqq2 As New ArrayList
-        Dim qqq3 As New ArrayList
-        Dim yllll As String
+        Dim cp As New ArrayList
+        Dim bc As New ArrayList
+        Dim yl As New ArrayList
         Dim lsk As Double
 
         ' kkkkzl selects one material group and must be below the number of groups that kaishiqian
         ' built. The three lists are indexed in step, so the same index gives the same material in
         ' each.
-        qqq1 = cpdazong(kkkkzl)
-        qqq2 = ypdazong(kkkkzl)
-        qqq3 = yldazong(kkkkzl)
+        cp = cpdazong(kkkkzl)
+        bc = ypdazong(kkkkzl)
+        yl = yldazong(kkkkzl)
 
-        cpleizhen = qqq1.Count
-        bclei1 = qqq2.Count
-        yulei1 = qqq3.Count
+        cpleizhen = cp.Count
+        bclei1 = bc.Count
+        yulei1 = yl.Count
 
         cplei = cpleizhen
         ' The upper bound is cplei, so each array has one slot more than there are pieces.
@@ -248,22 +247,21 @@ Partial Public Class youhua
 
 
 
-        yllll = ""
         ' With no pieces in the group the copy is skipped and the piece arrays keep their resized
         ' contents.
         If cpleizhen > 0 Then
             For j = 0 To cpleizhen - 1
-                cpinzhen(j) = qqq1(j)
+                cpinzhen(j) = cp(j)
             Next
         End If
 
         For j = 0 To bclei1 - 1
-            bcai1(j) = qqq2(j)
+            bcai1(j) = bc(j)
         Next
 
 
         For j = 0 To yulei1 - 1
-            yuliao2(j) = qqq3(j)
+            yuliao2(j) = yl(j)
         Next
         For j = 0 To yulei1 - 1
             yuliaohenzhen(j) = yuliao2(j)
@@ -435,19 +433,18 @@ Partial Public Class youhua
     '恢复初始化原始的没有优化过的数组
     Private Sub chushihua()
         Dim a As Integer
-        Dim qqq1 As New ArrayList
-        Dim qqq2 As New ArrayList
-        Dim qqq3 As New ArrayList
-        Dim yllll As String
+        Dim cp As New ArrayList
+        Dim bc As New ArrayList
+        Dim yl As New ArrayList
         Dim lsk As Double
         Dim geshu As Integer
-        qqq1 = cpdazong(kkkkzl)
-        qqq2 = ypdazong(kkkkzl)
-        qqq3 = yldazong(kkkkzl)
+        cp = cpdazong(kkkkzl)
+        bc = ypdazong(kkkkzl)
+        yl = yldazong(kkkkzl)
 
-        cpleizhen = qqq1.Count
-        bclei1 = qqq2.Count
-        yulei1 = qqq3.Count
+        cpleizhen = cp.Count
+        bclei1 = bc.Count
+        yulei1 = yl.Count
 
         cplei = cpleizhen
         ' These steps match paiban1. Changing the sizing, the sort order or the "True" filter in
@@ -482,20 +479,19 @@ Partial Public Class youhua
 
 
 
-        yllll = ""
         If cpleizhen > 0 Then
             For j = 0 To cpleizhen - 1
-                cpinzhen(j) = qqq1(j)
+                cpinzhen(j) = cp(j)
             Next
         End If
 
         For j = 0 To bclei1 - 1
-            bcai1(j) = qqq2(j)
+            bcai1(j) = bc(j)
         Next
 
 
         For j = 0 To yulei1 - 1
-            yuliao2(j) = qqq3(j)
+            yuliao2(j) = yl(j)
         Next
         For j = 0 To yulei1 - 1
             yuliaohenzhen(j) = yuliao2(j)

@@ -19,7 +19,7 @@ Partial Public Class youhua
         Dim cpinhh() As chanping
         Dim linshicpin10() As Integer
         Dim P1ggg, Max11 As Single
-        Dim pxshu, ii1, icpos, cpinnumb, yyyy, ia, danchipeibi As Integer
+        Dim pxshu, ii1, icpos, cpinnumb, ia, danchipeibi As Integer
         Dim jufeng1 As Single
         Dim fenbu, i, tt, pt, i1, bbb, markjk, markji, moni, moni1, limt, tim6, fenfujue3, ic As Integer
         ' Slots 1 and 2 hold the two leftovers of the current strip; slot 0 is only cleared.
@@ -27,7 +27,7 @@ Partial Public Class youhua
         Dim icflag, jie0, jg As Integer
         Dim per_cutting, xs, tmp1, tt1 As Single
         Dim Bancaixuanzhan As bancai
-        Dim ii, fl1, fl2, fl3, fl4, fghaf, jz, ji, pukaiflag As Integer
+        Dim ii, fl1, fl2, fl3, fl4, yiyongshu, jz, ji, pukaiflag As Integer
         Dim tt22, P1g, P1gg, langfei, ta4 As Single
         Dim ja, tim1 As Integer
         Dim maxcpmin, maxcpmin0 As Single
@@ -60,14 +60,14 @@ Partial Public Class youhua
         Dim zuijiarect1, zuijiarect2 As bancai
         Dim fenpaixiao(,) As ypbl
         Dim Kongpaixiao(,) As ypyuliao
-        Dim maxcpinnumb, jiaobbbb1 As Integer
+        Dim maxcpinnumb, yuliaokuaishu As Integer
         Dim maxcpmin1 As Single = 0
         Dim cmaxcp1 As Single = 0
         Dim maxcp As Single
         Dim maxcf As Single = 0
         maxcp = 0
         maxcpinnumb = 10000
-        jiaobbbb1 = 0
+        yuliaokuaishu = 0
         maxcpmin1 = 0
         cmaxcp1 = 0
         ' fenpaixiao has one row per recorded fill: columns 0 to 999 hold pieces, and column
@@ -176,7 +176,6 @@ Partial Public Class youhua
             End If
             tt1 = maxcpmin
             tim2 = 0
-            yyyy = 0
             tim11 = jilu
             tt1 = maxcpmin
             Max11 = 0.95
@@ -404,15 +403,15 @@ Partial Public Class youhua
                                                     For i = 0 To 15
                                                         kaishiypyliaolin(i).mark = 0
                                                     Next
-                                                    ' Per-candidate piece counts start at zero, so fghaf
+                                                    ' Per-candidate piece counts start at zero, so yiyongshu
                                                     ' below is 0. The test then requires remaining
                                                     ' demand of at least ja, which makes pt equal to ja.
                                                     For i = 0 To cplei - 1
                                                         linshicpin(i).shu = 0
                                                         cpinhh(i).shu = 0
                                                     Next
-                                                    fghaf = linshicpin(ia).shu
-                                                    If cpin(ia).shu - fghaf >= ja Then
+                                                    yiyongshu = linshicpin(ia).shu
+                                                    If cpin(ia).shu - yiyongshu >= ja Then
                                                         ji = ja
                                                         linshicpin(ia).shu = ja
                                                         langfei2 = 0
@@ -485,7 +484,7 @@ Partial Public Class youhua
                                                                 End If
                                                             Next
                                                             pt = ja
-                                                            If cpin(ia).shu - fghaf < pt Then pt = cpin(ia).shu - fghaf
+                                                            If cpin(ia).shu - yiyongshu < pt Then pt = cpin(ia).shu - yiyongshu
                                                             If ja > 0 Then
                                                                 ' Strip pieces sit at the sheet's x and step kuan +
                                                                 ' jufeng in y. flag 0 marks them unrotated. mark is
@@ -809,15 +808,15 @@ Partial Public Class youhua
                                                                 tmp1 = tt22 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 per_cutting = (((tim11 - (markjk + markji + moni + moni1 + 1)) * danchipeibi) + tt22) / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 cmaxcp1 = 0
-                                                                jiaobbbb1 = 0
+                                                                yuliaokuaishu = 0
                                                                 ' Slots 0 to 7 belong to Rectline(1) and 8 to 15 to
                                                                 ' Rectline(2). Only slots with mark 1 count, giving
                                                                 ' total offcut area cmaxcp1 and their number
-                                                                ' jiaobbbb1.
+                                                                ' yuliaokuaishu.
                                                                 For i = 0 To 15
                                                                     If kaishiypyliaolin(i).mark = 1 Then
                                                                         cmaxcp1 = cmaxcp1 + kaishiypyliaolin(i).chang * kaishiypyliaolin(i).kuan
-                                                                        jiaobbbb1 = jiaobbbb1 + 1
+                                                                        yuliaokuaishu = yuliaokuaishu + 1
                                                                     End If
                                                                 Next
                                                                 ' maxcp is the offcut share of the sheet divided by
@@ -840,7 +839,7 @@ Partial Public Class youhua
                                                                 ' fewer offcut pieces. In every case it must stay
                                                                 ' within kuaishu pieces and use more than maxcpmin
                                                                 ' of the sheet. Ties compare Single sums exactly.
-                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 0 And kudingzonghongflag = 1) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And jiaobbbb1 < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
+                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 0 And kudingzonghongflag = 1) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And yuliaokuaishu < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
                                                                     ' kudingzonghongflag records that the stored best is
                                                                     ' unrotated (0). The rotated blocks set it to 1, and
                                                                     ' the tie rules of all four blocks read it.
@@ -851,7 +850,7 @@ Partial Public Class youhua
                                                                     ' next pass of the While loop, while tt1, cmaxcp
                                                                     ' and maxcf are reset each pass.
                                                                     maxcf = maxcp
-                                                                    maxcpinnumb = jiaobbbb1
+                                                                    maxcpinnumb = yuliaokuaishu
                                                                     maxcpmin1 = cmaxcp1
                                                                     For i = 0 To 15
                                                                         kaishiypyliao(bcaiflag, i) = kaishiypyliaolin(i)
@@ -1008,8 +1007,8 @@ Partial Public Class youhua
                                                         linshicpin(i).shu = 0
                                                         cpinhh(i).shu = 0
                                                     Next
-                                                    fghaf = linshicpin(ia).shu
-                                                    If cpin(ia).shu - fghaf >= ja Then
+                                                    yiyongshu = linshicpin(ia).shu
+                                                    If cpin(ia).shu - yiyongshu >= ja Then
                                                         ji = ja
                                                         linshicpin(ia).shu = ja
                                                         langfei2 = 0
@@ -1065,7 +1064,7 @@ Partial Public Class youhua
                                                                 End If
                                                             Next
                                                             pt = ja
-                                                            If cpin(ia).shu - fghaf < pt Then pt = cpin(ia).shu - fghaf
+                                                            If cpin(ia).shu - yiyongshu < pt Then pt = cpin(ia).shu - yiyongshu
                                                             If ja > 0 Then
                                                                 For i = 0 To pt - 1
                                                                     ypbls1(i).mark = ia + 1
@@ -1317,11 +1316,11 @@ Partial Public Class youhua
                                                                 tmp1 = tt22 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 per_cutting = (((tim11 - (markjk + markji + moni + moni1 + 1)) * danchipeibi) + tt22) / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 cmaxcp1 = 0
-                                                                jiaobbbb1 = 0
+                                                                yuliaokuaishu = 0
                                                                 For i = 0 To 15
                                                                     If kaishiypyliaolin(i).mark = 1 Then
                                                                         cmaxcp1 = cmaxcp1 + kaishiypyliaolin(i).chang * kaishiypyliaolin(i).kuan
-                                                                        jiaobbbb1 = jiaobbbb1 + 1
+                                                                        yuliaokuaishu = yuliaokuaishu + 1
                                                                     End If
                                                                 Next
                                                                 maxcp = cmaxcp1 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan) / moushixishu
@@ -1335,12 +1334,12 @@ Partial Public Class youhua
                                                                 ' unrotated. It is also the only block that accepts
                                                                 ' a tie whose offcut area cmaxcp1 is larger than
                                                                 ' maxcpmin1.
-                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 1 And kudingzonghongflag = 0) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 > maxcpmin1) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And jiaobbbb1 < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
+                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 1 And kudingzonghongflag = 0) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 > maxcpmin1) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And yuliaokuaishu < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
                                                                     ' Marks the stored best as rotated for the tie
                                                                     ' rules.
                                                                     kudingzonghongflag = 1
                                                                     maxcf = maxcp
-                                                                    maxcpinnumb = jiaobbbb1
+                                                                    maxcpinnumb = yuliaokuaishu
                                                                     maxcpmin1 = cmaxcp1
                                                                     For i = 0 To 15
                                                                         kaishiypyliao(bcaiflag, i) = kaishiypyliaolin(i)
@@ -1464,8 +1463,8 @@ Partial Public Class youhua
                                                     For i = 0 To 15
                                                         kaishiypyliaolin(i).mark = 0
                                                     Next
-                                                    fghaf = linshicpin(ia).shu
-                                                    If cpin(ia).shu - fghaf >= ja Then
+                                                    yiyongshu = linshicpin(ia).shu
+                                                    If cpin(ia).shu - yiyongshu >= ja Then
                                                         ji = ja
                                                         linshicpin(ia).shu = ja
                                                         langfei2 = 0
@@ -1522,7 +1521,7 @@ Partial Public Class youhua
                                                                 End If
                                                             Next
                                                             pt = ja
-                                                            If cpin(ia).shu - fghaf < pt Then pt = cpin(ia).shu - fghaf
+                                                            If cpin(ia).shu - yiyongshu < pt Then pt = cpin(ia).shu - yiyongshu
                                                             If ja > 0 Then
                                                                 For i = 0 To pt - 1
                                                                     ypbls1(i).mark = ia + 1
@@ -1774,11 +1773,11 @@ Partial Public Class youhua
                                                                 tmp1 = tt22 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 per_cutting = (((tim11 - (markjk + markji + moni + moni1 + 1)) * danchipeibi) + tt22) / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 cmaxcp1 = 0
-                                                                jiaobbbb1 = 0
+                                                                yuliaokuaishu = 0
                                                                 For i = 0 To 15
                                                                     If kaishiypyliaolin(i).mark = 1 Then
                                                                         cmaxcp1 = cmaxcp1 + kaishiypyliaolin(i).chang * kaishiypyliaolin(i).kuan
-                                                                        jiaobbbb1 = jiaobbbb1 + 1
+                                                                        yuliaokuaishu = yuliaokuaishu + 1
                                                                     End If
                                                                 Next
                                                                 maxcp = cmaxcp1 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan) / moushixishu
@@ -1790,10 +1789,10 @@ Partial Public Class youhua
                                                                 ' without the larger-offcut-area case. So on equal
                                                                 ' score with unequal offcut area, this block keeps
                                                                 ' the existing best.
-                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 1 And kudingzonghongflag = 0) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And jiaobbbb1 < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
+                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 1 And kudingzonghongflag = 0) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And yuliaokuaishu < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
                                                                     kudingzonghongflag = 1
                                                                     maxcf = maxcp
-                                                                    maxcpinnumb = jiaobbbb1
+                                                                    maxcpinnumb = yuliaokuaishu
                                                                     maxcpmin1 = cmaxcp1
                                                                     For i = 0 To 15
                                                                         kaishiypyliao(bcaiflag, i) = kaishiypyliaolin(i)
@@ -1921,8 +1920,8 @@ Partial Public Class youhua
                                                     For i = 0 To 15
                                                         kaishiypyliaolin(i).mark = 0
                                                     Next
-                                                    fghaf = linshicpin(ia).shu
-                                                    If cpin(ia).shu - fghaf >= ja Then
+                                                    yiyongshu = linshicpin(ia).shu
+                                                    If cpin(ia).shu - yiyongshu >= ja Then
                                                         ji = ja
                                                         linshicpin(ia).shu = ja
                                                         langfei1 = 0
@@ -1978,7 +1977,7 @@ Partial Public Class youhua
                                                                 End If
                                                             Next
                                                             pt = ja
-                                                            If cpin(ia).shu - fghaf < pt Then pt = cpin(ia).shu - fghaf
+                                                            If cpin(ia).shu - yiyongshu < pt Then pt = cpin(ia).shu - yiyongshu
                                                             If ja > 0 Then
                                                                 For i = 0 To pt - 1
                                                                     ypbls1(i).mark = ia + 1
@@ -2240,11 +2239,11 @@ Partial Public Class youhua
                                                                 tmp1 = tt22 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 per_cutting = (((tim11 - (markjk + markji + moni + moni1 + 1)) * danchipeibi) + tt22) / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan)
                                                                 cmaxcp1 = 0
-                                                                jiaobbbb1 = 0
+                                                                yuliaokuaishu = 0
                                                                 For i = 0 To 15
                                                                     If kaishiypyliaolin(i).mark = 1 Then
                                                                         cmaxcp1 = cmaxcp1 + kaishiypyliaolin(i).chang * kaishiypyliaolin(i).kuan
-                                                                        jiaobbbb1 = jiaobbbb1 + 1
+                                                                        yuliaokuaishu = yuliaokuaishu + 1
                                                                     End If
                                                                 Next
                                                                 maxcp = cmaxcp1 / (Bancaixuanzhan.chang * Bancaixuanzhan.kuan) / moushixishu
@@ -2255,10 +2254,10 @@ Partial Public Class youhua
                                                                 ' The tie rules match the first unrotated block:
                                                                 ' with zonghongflag 0, an unrotated candidate takes
                                                                 ' over a rotated best of equal score.
-                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 0 And kudingzonghongflag = 1) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And jiaobbbb1 < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
+                                                                If ((tmp1 + ta1 + maxcp > tt1 + cmaxcp + maxcf) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And zonghongflag = 0 And kudingzonghongflag = 1) Or (tmp1 + ta1 + maxcp = tt1 + cmaxcp + maxcf And cmaxcp1 = maxcpmin1 And yuliaokuaishu < maxcpinnumb)) And markjk + markji + moni + moni1 + 1 <= kuaishu And tmp1 > maxcpmin Then
                                                                     kudingzonghongflag = 0
                                                                     maxcf = maxcp
-                                                                    maxcpinnumb = jiaobbbb1
+                                                                    maxcpinnumb = yuliaokuaishu
                                                                     maxcpmin1 = cmaxcp1
                                                                     For i = 0 To 15
                                                                         kaishiypyliao(bcaiflag, i) = kaishiypyliaolin(i)

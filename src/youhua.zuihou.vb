@@ -38,9 +38,8 @@ Partial Public Class youhua
         End If
         Dim p As Integer
         Dim bancaishengyu As bl
-        Dim xxxx, zzzz As Integer
         Dim zuihoushengfeng, yupeilv As Single
-        Dim yi, ypaaaa, i, fjm, bancaishijineng, j, m2, zongjineng, t, cntp, shuzhongyuchuli As Integer
+        Dim yi, yipaishu, i, fjm, bancaishijineng, j, m2, zongjineng, t, cntp, shuzhongyuchuli As Integer
         Dim yp As bancai()
         Dim ssh1 As Single
         Dim p1 As Integer
@@ -122,8 +121,6 @@ Partial Public Class youhua
 
         zongjineng = 0
         bancaishijineng = 0
-        zzzz = 0
-        xxxx = 0
         zuihoushu1 = 0
         zuihoushu2 = 0
         zuihoushu3 = 0
@@ -589,15 +586,15 @@ Partial Public Class youhua
                                             Next
                                             ' yipaiend1 becomes the grid parts (ypyp1), then the
                                             ' yp(1) parts (ypyp3), then the yp(2) parts (ypyp4),
-                                            ' end to end. After this loop ypaaaa is the number of
+                                            ' end to end. After this loop yipaishu is the number of
                                             ' entries in ypyp1. Each later loop adds its own
                                             ' count, taken from j at its first empty entry.
-                                            ypaaaa = 0
+                                            yipaishu = 0
                                             For j = 0 To ypcpinY - 1
                                                 If ypyp1(j).mark > 0 Then
                                                     yipaiend1(j) = ypyp1(j)
                                                 Else
-                                                    ypaaaa = j
+                                                    yipaishu = j
                                                     j = ypcpinY + 1
 
                                                 End If
@@ -605,17 +602,17 @@ Partial Public Class youhua
 
                                             For j = 0 To ypcpinY - 1
                                                 If ypyp3(j).mark > 0 Then
-                                                    yipaiend1(j + ypaaaa) = ypyp3(j)
+                                                    yipaiend1(j + yipaishu) = ypyp3(j)
                                                 Else
-                                                    ypaaaa = ypaaaa + j
+                                                    yipaishu = yipaishu + j
                                                     j = ypcpinY + 1
                                                 End If
                                             Next
                                             For j = 0 To ypcpinY - 1
                                                 If ypyp4(j).mark > 0 Then
-                                                    yipaiend1(j + ypaaaa) = ypyp4(j)
+                                                    yipaiend1(j + yipaishu) = ypyp4(j)
                                                 Else
-                                                    ypaaaa = ypaaaa + j
+                                                    yipaishu = yipaishu + j
                                                     j = ypcpinY + 1
                                                 End If
                                             Next
@@ -883,28 +880,28 @@ Partial Public Class youhua
                                                 j = ypcpinY + 1
                                             End If
                                         Next
-                                        ypaaaa = 0
+                                        yipaishu = 0
                                         For j = 0 To ypcpinY - 1
                                             If ypyp1(j).mark > 0 Then
                                                 yipaiend1(j) = ypyp1(j)
                                             Else
-                                                ypaaaa = j
+                                                yipaishu = j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp3(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp3(j)
+                                                yipaiend1(j + yipaishu) = ypyp3(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp4(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp4(j)
+                                                yipaiend1(j + yipaishu) = ypyp4(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
@@ -1156,28 +1153,28 @@ Partial Public Class youhua
                                                 j = ypcpinY + 1
                                             End If
                                         Next
-                                        ypaaaa = 0
+                                        yipaishu = 0
                                         For j = 0 To ypcpinY - 1
                                             If ypyp1(j).mark > 0 Then
                                                 yipaiend1(j) = ypyp1(j)
                                             Else
-                                                ypaaaa = j
+                                                yipaishu = j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp3(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp3(j)
+                                                yipaiend1(j + yipaishu) = ypyp3(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp4(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp4(j)
+                                                yipaiend1(j + yipaishu) = ypyp4(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
@@ -1433,28 +1430,28 @@ Partial Public Class youhua
                                                 j = ypcpinY + 1
                                             End If
                                         Next
-                                        ypaaaa = 0
+                                        yipaishu = 0
                                         For j = 0 To ypcpinY - 1
                                             If ypyp1(j).mark > 0 Then
                                                 yipaiend1(j) = ypyp1(j)
                                             Else
-                                                ypaaaa = j
+                                                yipaishu = j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp3(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp3(j)
+                                                yipaiend1(j + yipaishu) = ypyp3(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp4(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp4(j)
+                                                yipaiend1(j + yipaishu) = ypyp4(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
@@ -1706,28 +1703,28 @@ Partial Public Class youhua
                                                 j = ypcpinY + 1
                                             End If
                                         Next
-                                        ypaaaa = 0
+                                        yipaishu = 0
                                         For j = 0 To ypcpinY - 1
                                             If ypyp1(j).mark > 0 Then
                                                 yipaiend1(j) = ypyp1(j)
                                             Else
-                                                ypaaaa = j
+                                                yipaishu = j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp3(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp3(j)
+                                                yipaiend1(j + yipaishu) = ypyp3(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
                                         For j = 0 To ypcpinY - 1
                                             If ypyp4(j).mark > 0 Then
-                                                yipaiend1(j + ypaaaa) = ypyp4(j)
+                                                yipaiend1(j + yipaishu) = ypyp4(j)
                                             Else
-                                                ypaaaa = ypaaaa + j
+                                                yipaishu = yipaishu + j
                                                 j = ypcpinY + 1
                                             End If
                                         Next
